@@ -12,13 +12,10 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope>
     Public Class passwords_expiring_default_aspx
         Inherits Global.passwords_expiring_default
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared initialized As Boolean
         Private Shared fileDependencies As Object
-
-        Protected WithEvents litHead As Literal
-        Protected WithEvents Head1 As HtmlHead
-        Protected WithEvents form1 As HtmlForm
 
         <DebuggerNonUserCode>
         Public Sub New()
