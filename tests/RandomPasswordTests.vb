@@ -1,12 +1,10 @@
-Imports Passwordstate
-
 Public Class RandomPasswordTests
 
     <Fact>
     Public Sub ThePagesCallGivesSingleDigitsFromZeroToNine()
         Dim digits As New HashSet(Of String)
         For i As Integer = 1 To 300
-            Dim value As String = RandomPassword.Generate(True, False, 1, 1, False, False, True, False, False, False, "", False, "", 0, 0, "A", "D", 0, "", False, "")
+            Dim value As String = Passwordstate.RandomPassword.Generate(True, False, 1, 1, False, False, True, False, False, False, "", False, "", 0, 0, "A", "D", 0, "", False, "")
             Assert.Matches("^[0-9]$", value)
             digits.Add(value)
         Next
@@ -17,7 +15,7 @@ Public Class RandomPasswordTests
     Public Sub OtherCallsKeepToTheirLengthBoundsAndCharacterSets()
         Dim lengths As New HashSet(Of Integer)
         For i As Integer = 1 To 300
-            Dim value As String = RandomPassword.Generate(False, False, 6, 10, True, True, False, False, True, False, "", False, "", 0, 0, "", "", 0, "", False, "")
+            Dim value As String = Passwordstate.RandomPassword.Generate(False, False, 6, 10, True, True, False, False, True, False, "", False, "", 0, 0, "", "", 0, "", False, "")
             Assert.Matches("^[a-zA-Z()\[\]{}<>]{6,10}$", value)
             lengths.Add(value.Length)
         Next

@@ -1,5 +1,3 @@
-Imports Mono.Data.Sqlite
-
 Namespace Passwordstate
 
     ''' <summary>

@@ -2,9 +2,6 @@
 ' the members that the page calls. It binds itself on every request, shows the month of its
 ' selected date with links to the previous and next month, and raises AppointmentClick when an
 ' entry is clicked. It offers no editing.
-Imports System.ComponentModel
-Imports System.Globalization
-
 Namespace Telerik.Web.UI
 
     Public Enum SchedulerViewType
