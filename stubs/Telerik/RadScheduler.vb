@@ -159,9 +159,9 @@ Namespace Telerik.Web.UI
             Dim first As DateTime = MonthShown
             Dim day As DateTime = first.AddDays(-CInt(first.DayOfWeek))
             writer.Write("<style type=""text/css"">" & CategoryStyles & "</style><div class=""rsHeader"">")
-            RenderPostBackLink(writer, "rsPrevMonth", "nav:" & first.AddMonths(-1).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), "&lsaquo;")
+            RenderMonthLink(writer, "rsPrevMonth", first.AddMonths(-1), "&lsaquo;")
             writer.Write(" <span class=""rsDate"">" & HttpUtility.HtmlEncode(first.ToString("MMMM yyyy")) & "</span> ")
-            RenderPostBackLink(writer, "rsNextMonth", "nav:" & first.AddMonths(1).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), "&rsaquo;")
+            RenderMonthLink(writer, "rsNextMonth", first.AddMonths(1), "&rsaquo;")
             writer.Write("</div><table class=""rsContent rsMonthView""><tr>")
             For i As Integer = 0 To 6
                 writer.Write("<th>" & HttpUtility.HtmlEncode(day.AddDays(i).ToString("ddd")) & "</th>")
@@ -188,7 +188,11 @@ Namespace Telerik.Web.UI
             writer.Write("</div></div>")
         End Sub
 
-        Private Sub RenderPostBackLink(ByVal writer As HtmlTextWriter, ByVal cssClass As String, ByVal argument As String, ByVal text As String)
+        ''' <summary>
+        ''' A link that posts back "nav:" and the first day of month, as RaisePostBackEvent reads it.
+        ''' </summary>
+        Private Sub RenderMonthLink(ByVal writer As HtmlTextWriter, ByVal cssClass As String, ByVal month As DateTime, ByVal text As String)
+            Dim argument As String = "nav:" & month.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
             writer.Write("<a class=""" & cssClass & """ href=""" & HttpUtility.HtmlAttributeEncode(Page.ClientScript.GetPostBackClientHyperlink(Me, argument, True)) & """>" & text & "</a>")
         End Sub
 
