@@ -11,6 +11,7 @@ PORT=${PORT:-8080}
 FASTCGI_PORT=${FASTCGI_PORT:-9000}
 run=/tmp/security-site
 db=src/App_Data/security.db
+export PATH=$PATH:/usr/sbin MONO_IOMAP=all
 
 stop() {
   [[ -f $run/nginx.pid ]] && nginx -c "$run/nginx.conf" -s stop 2>/dev/null || true
@@ -23,7 +24,6 @@ start() {
     apt-get update
     DEBIAN_FRONTEND=noninteractive apt-get install -y mono-devel mono-fastcgi-server4 nginx-light sqlite3 curl
   fi
-  export PATH=$PATH:/usr/sbin MONO_IOMAP=all
   dotnet build src/App.vbproj
   [[ -f $db ]] || sqlite3 "$db" < src/App_Data/schema.sql
   stop
@@ -58,7 +58,7 @@ CONF
 
 case ${1:-start} in
   start) start ;;
-  stop) export PATH=$PATH:/usr/sbin; stop ;;
+  stop) stop ;;
   test)
     start
     trap stop EXIT
