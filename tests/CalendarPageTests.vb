@@ -21,14 +21,20 @@ Public Class CalendarPageTests
     Public Sub NextAndPreviousMonthShowTheirOwnEntries()
         Dim browser As New Browser("test-alice")
         Dim page As String = browser.Open(Browser.CalendarPath)
-        Dim nextMonth As String = browser.PostBack(page, "RadScheduler1", "nav:" & Today.AddDays(1 - Today.Day).AddMonths(1).ToString("yyyy-MM-dd"))
+        Dim nextMonth As String = browser.PostBack(page, "RadScheduler1", MonthLinkArgument(page, "rsNextMonth"))
 
         Assert.Contains("title=""Tree Path = \Infrastructure\Databases""", nextMonth)
         Assert.Contains("sql01 sa<br />9102", nextMonth)
         Assert.DoesNotContain("web01 admin", nextMonth)
-        Dim prevLink As String = Regex.Match(nextMonth, "rsPrevMonth"" href=""javascript:__doPostBack\(&#39;(\w+)&#39;,&#39;([\w:-]+)&#39;\)").Groups(2).Value
-        Assert.Matches(WebServersEntry, browser.PostBack(nextMonth, "RadScheduler1", prevLink))
+        Assert.Matches(WebServersEntry, browser.PostBack(nextMonth, "RadScheduler1", MonthLinkArgument(nextMonth, "rsPrevMonth")))
     End Sub
+
+    ''' <summary>
+    ''' The argument that the page's month link of that class posts back.
+    ''' </summary>
+    Private Shared Function MonthLinkArgument(ByVal page As String, ByVal cssClass As String) As String
+        Return Regex.Match(page, cssClass & """ href=""javascript:__doPostBack\(&#39;\w+&#39;,&#39;([\w:-]+)&#39;\)").Groups(1).Value
+    End Function
 
     <Fact>
     Public Sub ClickingAnEntryStoresItInTheSessionAndOpensThePasswordWindow()
