@@ -3,7 +3,8 @@ Public Class passwords_expiring_default
 
     ''' <summary>
     ''' Bounds are inclusive, so this holds rows 0 to 10 and columns 0 to 2: list name, colour index
-    ''' as text, tree path. It is an instance field, so it starts empty on every request.
+    ''' as text, tree path. AssignColourIndex makes room for more lists. It is an instance field, so
+    ''' it starts empty on every request.
     ''' </summary>
     Dim PasswordList(10, 2) As String
 
@@ -30,16 +31,13 @@ Public Class passwords_expiring_default
         ' With no rows every slot stays Nothing.
         If dt.Rows.Count = 0 Then
         Else
+            ' One row for each list, so no list overwrites another
+            If dt.Rows.Count > 10 Then ReDim PasswordList(dt.Rows.Count - 1, 2)
             For Each dr As DataRow In dt.Rows
                 PasswordList(i, 0) = dr("PasswordList")
                 PasswordList(i, 1) = i
                 PasswordList(i, 2) = dr("TreePath").ToString
                 i = i + 1
-                ' Slots wrap after ten, so with 12 lists the 11th and 12th overwrite slots 0 and
-                ' 1, and slot 10 is never filled.
-                If i = 10 Then
-                    i = 0
-                End If
             Next
         End If
         dt.Dispose()
@@ -64,7 +62,7 @@ Public Class passwords_expiring_default
         ' Get a random number between 0 and 9... With this random number being used for selection of a schedule colouring index
         Dim i As Integer
 
-        For counter As Integer = 0 To 9 Step 1 ' Loop through all ten potential password lists in the array
+        For counter As Integer = 0 To PasswordList.GetUpperBound(0) Step 1 ' Loop through all the password lists in the array
             If PasswordList(counter, 0) = e.Appointment.Attributes("PasswordList") Then
                 i = Passwordstate.RandomPassword.Generate(True, False, 1, 1, False, False, True, False, False, False, "", False, "", 0, 0, "A", "D", 0, "", False, "")
 
