@@ -24,8 +24,7 @@ Public Class passwords_expiring_default
     End Sub
 
     Public Sub AssignColourIndex()
-        Dim dt As DataTable = New DataTable
-        dt = Passwordstate.PasswordList.GetBasicPasswordListInformation()
+        Dim dt As DataTable = Passwordstate.PasswordList.GetBasicPasswordListInformation()
 
         Dim i As Integer = 0
         ' With no rows every slot stays Nothing.
@@ -55,10 +54,10 @@ Public Class passwords_expiring_default
 
         ' With addScriptTags True the call is wrapped in script tags, and the "CloseWindow" key
         ' registers it once per request.
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "CloseWindow", script.ToString(), True)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "CloseWindow", script, True)
     End Sub
 
-    Protected Sub RadScheduler1_AppointmentDataBound1(ByVal sender As Object, ByVal e As Telerik.Web.UI.SchedulerEventArgs) Handles RadScheduler1.AppointmentDataBound
+    Protected Sub RadScheduler1_AppointmentDataBound(ByVal sender As Object, ByVal e As Telerik.Web.UI.SchedulerEventArgs) Handles RadScheduler1.AppointmentDataBound
         ' Get a random number between 0 and 9... With this random number being used for selection of a schedule colouring index
         Dim i As Integer
 
