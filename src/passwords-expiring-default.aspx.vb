@@ -97,6 +97,6 @@ Public Class passwords_expiring_default
 
     Protected Sub RadScheduler1_DataBinding(ByVal sender As Object, ByVal e As EventArgs) Handles RadScheduler1.DataBinding
         ' This is assigned on every bind, so each rebind queries the expiring passwords again.
-        CType(RadScheduler1, Telerik.Web.UI.RadDataBoundControl).DataSource = Passwordstate.Password.QueryExpiringPasswordsCalenderView()
+        RadScheduler1.DataSource = Passwordstate.Password.QueryExpiringPasswordsCalenderView()
     End Sub
 End Class

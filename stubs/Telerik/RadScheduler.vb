@@ -41,18 +41,8 @@ Namespace Telerik.Web.UI
         Public ReadOnly Property Appointment As Appointment
     End Class
 
-    Public Class RadDataBoundControl
-        Inherits WebControl
-
-        Public Property DataSource As Object
-
-        Public Sub New()
-            MyBase.New(HtmlTextWriterTag.Div)
-        End Sub
-    End Class
-
     Public Class RadScheduler
-        Inherits RadDataBoundControl
+        Inherits WebControl
         Implements IPostBackEventHandler
 
         ' The background colour of each category class, as the skin gives them.
@@ -64,6 +54,11 @@ Namespace Telerik.Web.UI
 
         Private ReadOnly boundAppointments As New List(Of Appointment)
 
+        Public Sub New()
+            MyBase.New(HtmlTextWriterTag.Div)
+        End Sub
+
+        Public Property DataSource As Object
         Public Property Skin As String
         Public Property SelectedView As SchedulerViewType
         Public Property AllowDelete As Boolean
