@@ -229,10 +229,8 @@ Namespace ASP
             RadScheduler1 = scheduler
             scheduler.ApplyStyleSheetSkin(Me)
             scheduler.ID = "RadScheduler1"
-            Dim size As New Unit(100.0R, UnitType.Percentage)
-            scheduler.Width = size
-            size = New Unit(100.0R, UnitType.Percentage)
-            scheduler.Height = size
+            scheduler.Width = New Unit(100.0R, UnitType.Percentage)
+            scheduler.Height = New Unit(100.0R, UnitType.Percentage)
             scheduler.Skin = "Metro"
             ' The calendar is month-only and read-only. Delete, edit and insert are all off, so
             ' entries can only be clicked.
@@ -281,11 +279,9 @@ Namespace ASP
             Dim scheduler As RadScheduler
             Dim innerEnd As LiteralControl
             Dim parser As IParserAccessor
-            Dim size As New Unit(100.0R, UnitType.Percentage)
-            DirectCast(panel, WebControl).Width = size
-            size = New Unit(100.0R, UnitType.Percentage)
-            DirectCast(panel, WebControl).Height = size
-            DirectCast(panel, WebControl).CssClass = "mainPanel"
+            panel.Width = New Unit(100.0R, UnitType.Percentage)
+            panel.Height = New Unit(100.0R, UnitType.Percentage)
+            panel.CssClass = "mainPanel"
             innerStart = BuildInnerContainerStart()
             ' Insertion order is render order. The inner start opens two divs, which the inner end
             ' closes, so these must stay paired around the scheduler.
