@@ -1,5 +1,5 @@
 ''' <summary>
-''' The calendar page's jobs, run against the site with the rows of tests/seed.sql: test-alice may
+''' The calendar page as a user meets it, run against the site with the rows of tests/seed.sql: test-alice may
 ''' see the lists Web Servers and Databases, test-bob the list Payroll.
 ''' </summary>
 Public Class CalendarPageTests
